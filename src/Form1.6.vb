@@ -499,7 +499,8 @@ Partial Public Class Form1
         STREAM_GENERAL = ASM_GENERAL.GetManifestResourceStream("Cigarette.mscroll2.gif")
         ' If the resource name does not match exactly, GetManifestResourceStream returns Nothing
         ' and New Bitmap throws.
-        objDisplayBitmap_Calendar = New Bitmap(STREAM_GENERAL)
+        ' The GIF loads indexed, and GDI+ draws only on a non-indexed copy.
+        objDisplayBitmap_Calendar = New Bitmap(New Bitmap(STREAM_GENERAL))
         objDisplay_Calendar = Graphics.FromImage(objDisplayBitmap_Calendar)
 
     End Sub
