@@ -282,7 +282,8 @@ Partial Public Class Form1
             ' all run.
             Me.timTimer.Enabled = True
         Else
-            Application.Exit()
+            ' The form cannot end while it loads, so it closes as soon as it is shown.
+            AddHandler Shown, Sub() Close()
         End If
     End Sub
 

@@ -177,13 +177,14 @@ Partial Public Class Form1
             ' Years smoked you live.
             lblLung.Text = FormatNumber(50 + (((320616000 - dblResult) / 320616000) * 50), 4, TriState.True, TriState.False, TriState.False) & "%"
 
-            ' The bar grows one pixel per 10 days until it reaches 148 pixels, at 1480 days.
+            ' The bar stands on y 176 and grows upwards one pixel per 10 days until it reaches
+            ' 148 pixels, at 1480 days.
             If (((intY * 365) + intD) / 10) < 148 Then
-                ' Keep drawing downwards...
-                objDisplay_Savings.FillRectangle(GreenBrush, 28, 176, 8, CSng(-(((intY * 365) + intD) / 10)))
+                ' Keep drawing upwards...
+                objDisplay_Savings.FillRectangle(GreenBrush, 28, CSng(176 - (((intY * 365) + intD) / 10)), 8, CSng(((intY * 365) + intD) / 10))
             Else
                 ' We are at the cap...
-                objDisplay_Savings.FillRectangle(GreenBrush, 28, 176, 8, 148)
+                objDisplay_Savings.FillRectangle(GreenBrush, 28, 176 - 148, 8, 148)
             End If
 
             ' Expectancy calculation:

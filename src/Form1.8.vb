@@ -155,7 +155,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub picCalc_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picCalc.MouseUp
-        If TimerYear.Interval > 0 Then TimerYear.Interval = 0 : DrawNumericDaysOfMonthMatrix(stDate)
+        If TimerYear.Interval > 0 Then TimerYear.Enabled = False : DrawNumericDaysOfMonthMatrix(stDate)
     End Sub
 
 
