@@ -69,11 +69,15 @@ Public MustInherit Class FormTest
         Application.DoEvents()
     End Sub
 
-    ''' <summary>A registered copy: the first start makes the database, then IsRegistered is written.</summary>
-    Protected Function StartRegistered() As Cigarette.Form1
+    ''' <summary>The first start makes the database, then the value is written before the next.</summary>
+    Protected Shared Function StartWith(ByVal column As String, ByVal value As Object) As Cigarette.Form1
         Finish(Start())
-        Store("IsRegistered", "True")
+        Store(column, value)
         Return Start()
+    End Function
+
+    Protected Shared Function StartRegistered() As Cigarette.Form1
+        Return StartWith("IsRegistered", "True")
     End Function
 
     Protected Shared Sub Press(ByVal target As Control, ByVal x As Integer, ByVal y As Integer)

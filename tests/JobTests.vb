@@ -50,9 +50,7 @@ Public Class JobTests
     Public Sub Job03_TimerShowsTheFiguresSinceQuitting()
         OnUiThread(
             Sub()
-                Finish(Start())
-                Store("QuitDate", DbDate(Today.AddDays(-500)))
-                Dim f As Cigarette.Form1 = Start()
+                Dim f As Cigarette.Form1 = StartWith("QuitDate", DbDate(Today.AddDays(-500)))
                 Raise(f.timTimer, "OnTick", EventArgs.Empty)
                 Assert.StartsWith("1y,135d,", f.lblNotSmokedFor.Text)
                 Assert.StartsWith("0y,41d,", f.lblLifeExpectancy.Text)
@@ -102,9 +100,7 @@ Public Class JobTests
     Public Sub Job05_ExpiredTrialRefusesTheButtonsButNotExit()
         OnUiThread(
             Sub()
-                Finish(Start())
-                Store("DateInstalled", Today.AddDays(-8).ToString("yyyy-M-d"))
-                Dim f As Cigarette.Form1 = Start()
+                Dim f As Cigarette.Form1 = StartWith("DateInstalled", Today.AddDays(-8).ToString("yyyy-M-d"))
                 Press(f.picToolbar, 16, 10)
                 Assert.False(f.fraNonSmoker.Visible)
                 Assert.Equal({"Your trial has now expired. Please register to continue using and to enable further development."}, Messages)

@@ -93,9 +93,7 @@ Public Class RuleTests
     Public Sub TrialStillRunsOnTheSeventhDay()
         OnUiThread(
             Sub()
-                Finish(Start())
-                Store("DateInstalled", Today.AddDays(-7).ToString("yyyy-M-d"))
-                Dim f As Cigarette.Form1 = Start()
+                Dim f As Cigarette.Form1 = StartWith("DateInstalled", Today.AddDays(-7).ToString("yyyy-M-d"))
                 Press(f.picToolbar, 16, 10)
                 Assert.True(f.fraNonSmoker.Visible)
                 Finish(f)
@@ -107,9 +105,7 @@ Public Class RuleTests
     Public Sub SavingsBarStopsAt148Pixels()
         OnUiThread(
             Sub()
-                Finish(Start())
-                Store("QuitDate", DbDate(Today.AddDays(-2000)))
-                Dim f As Cigarette.Form1 = Start()
+                Dim f As Cigarette.Form1 = StartWith("QuitDate", DbDate(Today.AddDays(-2000)))
                 Raise(f.timTimer, "OnTick", EventArgs.Empty)
                 Dim bar As Bitmap = CType(f.picSavings.Image, Bitmap)
                 Assert.Equal(Color.Green.ToArgb(), bar.GetPixel(30, 28).ToArgb())
