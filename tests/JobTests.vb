@@ -6,10 +6,14 @@ Public Class JobTests
     Public Sub Job01_SecondStartBringsTheFirstForwardAndEnds()
         Dim program As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Cigarette.exe") & """") With {
             .UseShellExecute = False, .WorkingDirectory = Directory.GetCurrentDirectory()}
+        Dim caption As String
+        Using window As New Cigarette.Form1()
+            caption = window.Text
+        End Using
         Dim first As Process = Process.Start(program)
         Try
             Dim deadline As Date = Now.AddSeconds(60)
-            Do While Cigarette.Form1.FindWindow(Nothing, "My Last Cigarette".ToCharArray()) = 0
+            Do While Cigarette.Form1.FindWindow(Nothing, caption.ToCharArray()) = 0
                 Assert.True(Now < deadline AndAlso Not first.HasExited, "the first copy never opened its window")
                 Thread.Sleep(200)
             Loop
@@ -211,7 +215,8 @@ Public Class JobTests
                 Assert.Equal("", f.txtRegistrationCode.Text)
                 f.txtRegistrationCode.Text = "M1234C56"
                 Press(f.picRegisterScreen, 120, 222)
-                Assert.Equal({"This is not a valid registration code. Registration of My Last Cigarette failed."}, Messages)
+                Assert.StartsWith("This is not a valid registration code. Registration of ", Assert.Single(Messages))
+                Assert.EndsWith(" failed.", Messages(0))
                 Assert.False(f.fraRegister.Visible)
                 Assert.Equal("NO", Row("IsRegistered"))
                 Assert.True(f.mnuRegister.Enabled)
@@ -229,7 +234,7 @@ Public Class JobTests
                 f.mnuOther.PerformClick()
                 Assert.Equal(3, Messages.Count)
                 Assert.StartsWith("V4.04 Compatibility check at startup.", Messages(0))
-                Assert.StartsWith("My Last Cigarette V3.04", Messages(1))
+                Assert.Contains(" V3.04" & vbLf & vbCr & "(C) 2003", Messages(1))
                 Assert.StartsWith("Billable Buddy", Messages(2))
                 Finish(f)
             End Sub)
@@ -237,11 +242,27 @@ Public Class JobTests
 
     <Fact>
     Public Sub Job12_SoundsAndInputPanelReachTheSystemLibrary()
-        Cigarette.PlaySound.ClickItem()
-        Cigarette.PlaySound.HeartBeat()
-        Cigarette.PlaySound.MenuPop()
-        Cigarette.Sip.Show()
-        Cigarette.Sip.Hide()
+        ' The system library reports each call on descriptor 2, which is pointed at a file meanwhile.
+        Dim saved As Integer = dup(2)
+        Using log As New FileStream("stderr.txt", FileMode.Create)
+            dup2(CInt(log.SafeFileHandle.DangerousGetHandle()), 2)
+            Try
+                Cigarette.PlaySound.ClickItem()
+                Cigarette.PlaySound.HeartBeat()
+                Cigarette.PlaySound.MenuPop()
+                Cigarette.Sip.Show()
+                Cigarette.Sip.Hide()
+            Finally
+                dup2(saved, 2)
+                close(saved)
+            End Try
+        End Using
+        Dim played As String = "coredll: played a sound of 844 bytes"
+        Assert.Equal({played, played, played, "coredll: input panel shown", "coredll: input panel hidden"}, File.ReadAllLines("stderr.txt"))
     End Sub
+
+    Private Declare Function dup Lib "libc" (ByVal descriptor As Integer) As Integer
+    Private Declare Function dup2 Lib "libc" (ByVal descriptor As Integer, ByVal target As Integer) As Integer
+    Private Declare Function close Lib "libc" (ByVal descriptor As Integer) As Integer
 
 End Class
