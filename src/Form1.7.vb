@@ -448,8 +448,8 @@ Partial Public Class Form1
             decimal_point = False
             txtPayment.Text = ""
         End If
-        ' A lone "." cannot be converted by CDbl, so negation is skipped.
-        If txtPayment.Text = "." Then
+        ' A lone separator, "." or ",", cannot be converted by CDbl, so negation is skipped.
+        If txtPayment.Text = "." Or txtPayment.Text = "," Then
             Exit Sub
         End If
         If RTrim(txtPayment.Text) <> "" Then

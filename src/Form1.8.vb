@@ -31,8 +31,8 @@ Partial Public Class Form1
         ' are stored as 0.00.
         If (e.X > 68 And e.X < 86 And e.Y > 110 And e.Y < 128) Then
             PlaySound.ClickItem()
-            ' An empty display becomes 0 so CDbl below does not fail.
-            If RTrim(txtPayment.Text) = "" Then txtPayment.Text = "0"
+            ' An empty display or a lone separator becomes 0 so CDbl below does not fail.
+            If RTrim(txtPayment.Text) = "" Or txtPayment.Text = "." Or txtPayment.Text = "," Then txtPayment.Text = "0"
             Select Case strCalling_Type
                 Case "txtPerPacket"
                     If CDbl(txtPayment.Text) < 0 Then

@@ -25,8 +25,8 @@ Partial Public Class Form1
         j = Split(strDate, "/", -1, CompareMethod.Text)
 
 
-        ' Two-digit years 40 to 99 become 19xx and 00 to 09 become 20xx. Any other two-digit year,
-        ' and any year not two characters long, is kept as typed.
+        ' Two-digit years 40 to 99 become 19xx and 00 to 39 become 20xx. A year not two
+        ' characters long is kept as typed.
         If Len(RTrim(j(2))) = 2 Then
             Select Case RTrim(j(2))
                 Case "40" : j(2) = "1940"
@@ -99,6 +99,7 @@ Partial Public Class Form1
                 Case "07" : j(2) = "2007"
                 Case "08" : j(2) = "2008"
                 Case "09" : j(2) = "2009"
+                Case "10" To "39" : j(2) = "20" & RTrim(j(2))
 
             End Select
 

@@ -9,7 +9,7 @@ Public Class RuleTests
                 Dim f As Cigarette.Form1 = Start()
                 Assert.Equal("2003-12-25 00:00:00", CallPrivate(f, "ConvertDateToDBFormat", "12/25/03"))
                 Assert.Equal("1945-1-2 00:00:00", CallPrivate(f, "ConvertDateToDBFormat", "1/2/45"))
-                Assert.Equal("25-1-2 00:00:00", CallPrivate(f, "ConvertDateToDBFormat", "1/2/25"))
+                Assert.Equal("2025-1-2 00:00:00", CallPrivate(f, "ConvertDateToDBFormat", "1/2/25"))
                 SetPrivate(f, "sDS", "UK")
                 SetPrivate(f, "strQuitStart", "QUIT")
                 f.txtQuitH.Text = "08" : f.txtQuitM.Text = "05"
@@ -26,6 +26,9 @@ Public Class RuleTests
             Sub()
                 Dim f As Cigarette.Form1 = StartRegistered()
                 f.mnuSettings.PerformClick()
+                Press(f.picSettings, 180, 190)
+                Keys(f, ".NK")
+                Assert.Equal("0,00", f.txtExpected.Text)
                 f.txtPerPacket.Text = "1.234,50" : f.txtExpected.Text = "80,5"
                 f.txtQuit.Text = "05.01.2025" : f.txtStarted.Text = "01.02.2020"
                 Press(f.picSettings, 120, 222)
