@@ -182,13 +182,13 @@ Partial Public Class Form1
                     dblExpected = CLng(CDbl(dtr("LifeExpectancy")))
 
                 End While
-
-                dtr.Close()
-                cmd.Dispose()
             Catch e1 As SqlCeException
                 MsgBox("Get Values:Database failure occured: " & e1.Message & " is invalid." & SQL1)
             Catch ex As Exception
                 MsgBox("Get Values:The following Error occured: " & ex.Message & "." & SQL1)
+            Finally
+                dtr.Close()
+                cmd.Dispose()
             End Try
 
             ' Runs whether or not the reads succeeded, since it sits after the Try.
@@ -390,6 +390,7 @@ Partial Public Class Form1
     ''' DrawJoin.
     ''' </summary>
     Private Sub Toolbar_CLS()
+        objDisplay_ToolbarObject.Dispose()
         objDisplay_ToolbarObject = Graphics.FromImage(objDisplayBitmap_ToolbarObject)
         objDisplay_ToolbarObject.DrawImage(PERSISTENT_BITMAP_ToolbarObject, 0, 0)
     End Sub

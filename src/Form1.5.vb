@@ -225,6 +225,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub VitalSigns_CLS()
         ' The display buffer:
+        objDisplay_VitalSigns.Dispose()
         objDisplay_VitalSigns = Graphics.FromImage(objDisplayBitmap_VitalSigns)
         objDisplay_VitalSigns.DrawImage(PERSISTENT_BITMAP_VitalSigns, 0, 0)
     End Sub
@@ -235,6 +236,7 @@ Partial Public Class Form1
 
     Private Sub Savings_CLS()
         ' The display buffer:
+        objDisplay_Savings.Dispose()
         objDisplay_Savings = Graphics.FromImage(objDisplayBitmap_Savings)
         objDisplay_Savings.DrawImage(PERSISTENT_BITMAP_Savings, 0, 0)
     End Sub

@@ -236,6 +236,9 @@ Partial Public Class Form1
                 picTheEvidence.Image = objDisplayBitmap_TheEvidence
 
         End Select
+        ' The picture is drawn into the shared bitmap, so it and its stream are no longer needed.
+        scary_bitmap.Dispose()
+        stream_general.Close()
 
     End Sub
 
@@ -282,6 +285,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub SETTINGS_CLS()
 
+        objDisplay_Settings.Dispose()
         objDisplay_Settings = Graphics.FromImage(objDisplayBitmap_Settings)
         objDisplay_Settings.DrawImage(PERSISTENT_BITMAP_Settings, 0, 0)
 
@@ -372,6 +376,10 @@ Partial Public Class Form1
 
     Public Sub TimerYear_tick()
 
+        ' The calendar is cleared and redrawn as in Calendar_AddYear, so the old title and days go.
+        Call Calendar_CLS()
+        Call DisplayCalendarDaysBarSunToSat()
+
         ' Values of ButtonDirection other than 1 and 2 leave stDate unchanged.
         Select Case ButtonDirection
             Case 1
@@ -384,6 +392,9 @@ Partial Public Class Form1
                 stDate = DateAdd("yyyy", -1, stDate)
                 Call drawmonthname(stDate)
         End Select
+        Call DrawNumericDaysOfMonthMatrix(stDate)
+        Call Display_Calendar()
+        txtCalendarDate.Text = CStr(stDate)
 
     End Sub
 
@@ -404,7 +415,7 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' The title is drawn before the day matrix, and neither step clears the calendar first.
+    ''' The calendar is cleared first, then the title is drawn before the day matrix.
     ''' </summary>
     Public Sub OpenCloseCalendar(ByVal dtInitial As DateTime)
 
@@ -414,6 +425,9 @@ Partial Public Class Form1
         prevX = 0
         prevY = 0
 
+        Call Calendar_CLS()
+        Call DisplayCalendarDaysBarSunToSat()
+
         'Sets Months Name
         Call drawmonthname(stDate)
 
@@ -422,6 +436,7 @@ Partial Public Class Form1
 
         'Redraws contents of calendar
         Call DrawNumericDaysOfMonthMatrix(stDate)
+        Call Display_Calendar()
 
     End Sub
 
@@ -457,7 +472,7 @@ Partial Public Class Form1
     ''' aDateArray(arrayDay) must hold numeric text, because CInt throws on anything else. That
     ''' number then indexes aDayWidth, which Initialise_Calendar fills only for 1 to 31.
     ''' </summary>
-    Private Sub HighlightCurrentOrSelectedDate(ByVal xC As Integer, ByVal yC As Integer, ByVal xP As Integer, ByVal yP As Integer, ByVal arrayDay As Integer)
+    Private Sub HighlightCurrentOrSelectedDate(ByVal xC As Integer, ByVal yC As Integer, ByRef xP As Integer, ByRef yP As Integer, ByVal arrayDay As Integer)
 
         'Xc & Yc current x & y values
         'Xp & Yp previous x & y values.
@@ -496,11 +511,14 @@ Partial Public Class Form1
     Private Sub Calendar_CLS()
 
         'Clears the calendar.
+        If Not objDisplay_Calendar Is Nothing Then objDisplay_Calendar.Dispose()
+        If Not objDisplayBitmap_Calendar Is Nothing Then objDisplayBitmap_Calendar.Dispose()
         STREAM_GENERAL = ASM_GENERAL.GetManifestResourceStream("Cigarette.mscroll2.gif")
         ' If the resource name does not match exactly, GetManifestResourceStream returns Nothing
         ' and New Bitmap throws.
         ' The GIF loads indexed, and GDI+ draws only on a non-indexed copy.
         objDisplayBitmap_Calendar = New Bitmap(New Bitmap(STREAM_GENERAL))
+        STREAM_GENERAL.Close()
         objDisplay_Calendar = Graphics.FromImage(objDisplayBitmap_Calendar)
 
     End Sub
