@@ -177,23 +177,23 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Initialise_Database()
-        Dim strTokens As String
-        Dim mySQL As SqlServerCe.SqlCeEngine
+        Dim strConnection As String
+        Dim sqlEngine As SqlServerCe.SqlCeEngine
 
         Try
             'If the File does not exist create it.....
             If Not File.Exists("\my documents\Cigarette.sdf") Then
                 ' create connection string and SQLCE Engine object for database routines
-                strTokens = "data source =\my documents\Cigarette.sdf ;SSCE:Database Password=YOUR_DATABASE_PASSWORD"
-                mySQL = New SqlServerCe.SqlCeEngine
-                mySQL.LocalConnectionString = strTokens
+                strConnection = "data source =\my documents\Cigarette.sdf ;SSCE:Database Password=YOUR_DATABASE_PASSWORD"
+                sqlEngine = New SqlServerCe.SqlCeEngine
+                sqlEngine.LocalConnectionString = strConnection
                 'We will create a database and add in the cigtable table and add the data row.
-                mySQL.CreateDatabase()
+                sqlEngine.CreateDatabase()
                 ' The table is meant to hold one row. Updates elsewhere have no WHERE clause, and
                 ' reads keep the last row.
                 ExecuteSQLCommand("CREATE TABLE cigtable ( C_ID int IDENTITY (100,1) Primary Key, QuitDate datetime, StartedDate datetime, NumberSmoked int, PricePerPacket real, LifeExpectancy real, SerialNo nvarchar(30) ,DateInstalled nvarchar(30),IsRegistered nvarchar(30))")
-                mySQL.Dispose()
-                mySQL = Nothing
+                sqlEngine.Dispose()
+                sqlEngine = Nothing
                 ' The serial is derived from the current date and time, so installs made at
                 ' different moments get different serials.
                 Dim sTemp1 As String = Year(Now()) Mod 30 & Second(Now()) & (Month(Now()) * 37) Mod 15 & Mid(CStr(Day(Now()) * 3827), 2, 3) & Day(Now())

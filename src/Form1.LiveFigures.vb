@@ -4,8 +4,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' Callers make a single panel visible after this, so only one section shows at a time.
     ''' </summary>
-    Private Sub H_A_F()
-        ' Hide All Frames
+    Private Sub HideAllFrames()
 
         Me.fraLifeExpectancy.Visible = False
         Me.fraNonSmoker.Visible = False

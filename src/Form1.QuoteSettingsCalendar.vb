@@ -526,10 +526,10 @@ Partial Public Class Form1
     Public Sub drawmonthname(ByVal iDate As Date)
         'Draws the month and year of the date as the calendar's title
 
-        STREAM_generalonthName = MonthName(Month(iDate), True) & " " & Year(iDate)
+        strMonthName = MonthName(Month(iDate), True) & " " & Year(iDate)
         ' The title always draws at 38, 7 with no clearing, so the caller must clear the calendar
         ' first or the old title stays underneath.
-        objDisplay_Calendar.DrawString(STREAM_generalonthName, GeneralFont7, BlackBrush, 38, 7)
+        objDisplay_Calendar.DrawString(strMonthName, GeneralFont7, BlackBrush, 38, 7)
 
     End Sub
 

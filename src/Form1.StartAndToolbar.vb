@@ -292,85 +292,85 @@ Partial Public Class Form1
     ''' in picToolbar_MouseDown. Buttons 5 and 7 are one pixel wider (32 instead of 31). Any other
     ''' value only clears the highlight.
     ''' </summary>
-    Private Sub DrawJoin(ByVal intSelected As Integer)
-        Dim tempVillageX As Integer
+    Private Sub DrawToolbarOutline(ByVal intSelected As Integer)
+        Dim intButtonX As Integer
 
         ' Wipes the previous outline so only one button is highlighted at a time.
         Toolbar_CLS()
         Select Case intSelected
             Case 1
-                tempVillageX = 1
+                intButtonX = 1
                 ' The top and bottom edges start one pixel in from the sides. The short strokes at
                 ' y=2 and y=32 each add one pixel inside a corner, so the corners come out
                 ' rounded.
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 1, 1, tempVillageX + 31, 1)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 1, 33, tempVillageX + 31, 33)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX, 2, tempVillageX, 33)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 31, 2, tempVillageX + 31, 33)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 1, 2, tempVillageX, 2)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 30, 2, tempVillageX + 31, 2)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 1, 32, tempVillageX, 32)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 30, 32, tempVillageX + 31, 32)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 1, 1, intButtonX + 31, 1)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 1, 33, intButtonX + 31, 33)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX, 2, intButtonX, 33)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 31, 2, intButtonX + 31, 33)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 1, 2, intButtonX, 2)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 30, 2, intButtonX + 31, 2)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 1, 32, intButtonX, 32)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 30, 32, intButtonX + 31, 32)
             Case 2
-                tempVillageX = 35
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 1, 1, tempVillageX + 31, 1)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 1, 33, tempVillageX + 31, 33)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX, 2, tempVillageX, 33)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 31, 2, tempVillageX + 31, 33)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 1, 2, tempVillageX, 2)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 30, 2, tempVillageX + 31, 2)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 1, 32, tempVillageX, 32)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 30, 32, tempVillageX + 31, 32)
+                intButtonX = 35
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 1, 1, intButtonX + 31, 1)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 1, 33, intButtonX + 31, 33)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX, 2, intButtonX, 33)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 31, 2, intButtonX + 31, 33)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 1, 2, intButtonX, 2)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 30, 2, intButtonX + 31, 2)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 1, 32, intButtonX, 32)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 30, 32, intButtonX + 31, 32)
             Case 3
-                tempVillageX = 69
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 1, 1, tempVillageX + 31, 1)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 1, 33, tempVillageX + 31, 33)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX, 2, tempVillageX, 33)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 31, 2, tempVillageX + 31, 33)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 1, 2, tempVillageX, 2)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 30, 2, tempVillageX + 31, 2)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 1, 32, tempVillageX, 32)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 30, 32, tempVillageX + 31, 32)
+                intButtonX = 69
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 1, 1, intButtonX + 31, 1)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 1, 33, intButtonX + 31, 33)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX, 2, intButtonX, 33)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 31, 2, intButtonX + 31, 33)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 1, 2, intButtonX, 2)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 30, 2, intButtonX + 31, 2)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 1, 32, intButtonX, 32)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 30, 32, intButtonX + 31, 32)
             Case 4
-                tempVillageX = 103
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 1, 1, tempVillageX + 31, 1)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 1, 33, tempVillageX + 31, 33)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX, 2, tempVillageX, 33)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 31, 2, tempVillageX + 31, 33)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 1, 2, tempVillageX, 2)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 30, 2, tempVillageX + 31, 2)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 1, 32, tempVillageX, 32)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 30, 32, tempVillageX + 31, 32)
+                intButtonX = 103
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 1, 1, intButtonX + 31, 1)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 1, 33, intButtonX + 31, 33)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX, 2, intButtonX, 33)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 31, 2, intButtonX + 31, 33)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 1, 2, intButtonX, 2)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 30, 2, intButtonX + 31, 2)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 1, 32, intButtonX, 32)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 30, 32, intButtonX + 31, 32)
             Case 5
-                tempVillageX = 137
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 1, 1, tempVillageX + 32, 1)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 1, 33, tempVillageX + 32, 33)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX, 2, tempVillageX, 33)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 32, 2, tempVillageX + 32, 33)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 1, 2, tempVillageX, 2)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 31, 2, tempVillageX + 32, 2)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 1, 32, tempVillageX, 32)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 31, 32, tempVillageX + 32, 32)
+                intButtonX = 137
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 1, 1, intButtonX + 32, 1)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 1, 33, intButtonX + 32, 33)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX, 2, intButtonX, 33)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 32, 2, intButtonX + 32, 33)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 1, 2, intButtonX, 2)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 31, 2, intButtonX + 32, 2)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 1, 32, intButtonX, 32)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 31, 32, intButtonX + 32, 32)
             Case 6
-                tempVillageX = 172
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 1, 1, tempVillageX + 31, 1)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 1, 33, tempVillageX + 31, 33)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX, 2, tempVillageX, 33)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 31, 2, tempVillageX + 31, 33)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 1, 2, tempVillageX, 2)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 30, 2, tempVillageX + 31, 2)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 1, 32, tempVillageX, 32)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 30, 32, tempVillageX + 31, 32)
+                intButtonX = 172
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 1, 1, intButtonX + 31, 1)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 1, 33, intButtonX + 31, 33)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX, 2, intButtonX, 33)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 31, 2, intButtonX + 31, 33)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 1, 2, intButtonX, 2)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 30, 2, intButtonX + 31, 2)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 1, 32, intButtonX, 32)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 30, 32, intButtonX + 31, 32)
             Case 7
-                tempVillageX = 206
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 1, 1, tempVillageX + 32, 1)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 1, 33, tempVillageX + 32, 33)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX, 2, tempVillageX, 33)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 32, 2, tempVillageX + 32, 33)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 1, 2, tempVillageX, 2)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 31, 2, tempVillageX + 32, 2)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 1, 32, tempVillageX, 32)
-                objDisplay_ToolbarObject.DrawLine(YellowPen, tempVillageX + 31, 32, tempVillageX + 32, 32)
+                intButtonX = 206
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 1, 1, intButtonX + 32, 1)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 1, 33, intButtonX + 32, 33)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX, 2, intButtonX, 33)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 32, 2, intButtonX + 32, 33)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 1, 2, intButtonX, 2)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 31, 2, intButtonX + 32, 2)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 1, 32, intButtonX, 32)
+                objDisplay_ToolbarObject.DrawLine(YellowPen, intButtonX + 31, 32, intButtonX + 32, 32)
 
 
         End Select
@@ -387,7 +387,7 @@ Partial Public Class Form1
 
     ''' <summary>
     ''' Redraws the unmarked toolbar image over the working bitmap, erasing any outline drawn by
-    ''' DrawJoin.
+    ''' DrawToolbarOutline.
     ''' </summary>
     Private Sub Toolbar_CLS()
         objDisplay_ToolbarObject.Dispose()
@@ -401,8 +401,8 @@ Partial Public Class Form1
         GC.Collect()
 
 
-        ' Hit ranges line up with DrawJoin's offsets. Clicks in the one- or two-pixel gaps between
-        ' buttons, or past 238, do nothing.
+        ' Hit ranges line up with DrawToolbarOutline's offsets. Clicks in the one- or two-pixel gaps
+        ' between buttons, or past 238, do nothing.
         If e.X >= 0 And e.X <= 32 Then
             ' The trial lock covers buttons 1 to 6 only. Button 7, which exits, always works.
             If flgCigaretteTrialExpired = True Then
@@ -410,11 +410,11 @@ Partial Public Class Form1
                 Exit Sub
             End If
 
-            DrawJoin(1)
+            DrawToolbarOutline(1)
 
             PlaySound.HeartBeat()
 
-            H_A_F()
+            HideAllFrames()
             Me.fraNonSmoker.Visible = True
         End If
 
@@ -426,11 +426,11 @@ Partial Public Class Form1
             End If
 
 
-            DrawJoin(2)
+            DrawToolbarOutline(2)
 
             PlaySound.HeartBeat()
 
-            H_A_F()
+            HideAllFrames()
             Me.fraLifeExpectancy.Visible = True
         End If
 
@@ -441,11 +441,11 @@ Partial Public Class Form1
             End If
 
 
-            DrawJoin(3)
+            DrawToolbarOutline(3)
 
             PlaySound.HeartBeat()
 
-            H_A_F()
+            HideAllFrames()
             Me.fraSavings.Visible = True
         End If
 
@@ -457,11 +457,11 @@ Partial Public Class Form1
             End If
 
 
-            DrawJoin(4)
+            DrawToolbarOutline(4)
 
             PlaySound.HeartBeat()
 
-            H_A_F()
+            HideAllFrames()
             Me.fraVitalSigns.Visible = True
         End If
 
@@ -472,11 +472,11 @@ Partial Public Class Form1
                 Exit Sub
             End If
 
-            DrawJoin(5)
+            DrawToolbarOutline(5)
 
             PlaySound.HeartBeat()
 
-            H_A_F()
+            HideAllFrames()
             Me.fraQuote.Visible = True
         End If
 
@@ -487,18 +487,18 @@ Partial Public Class Form1
                 Exit Sub
             End If
 
-            DrawJoin(6)
+            DrawToolbarOutline(6)
 
             PlaySound.HeartBeat()
 
-            H_A_F()
+            HideAllFrames()
             Me.fraTheEvidence.Visible = True
         End If
 
         If e.X >= 206 And e.X <= 238 Then
 
 
-            DrawJoin(7)
+            DrawToolbarOutline(7)
 
             PlaySound.HeartBeat()
 

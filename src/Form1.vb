@@ -64,7 +64,7 @@ Partial Public Class Form1
     Dim strLine(12) As String
     Dim intReportPosition As Integer
 
-    Dim STREAM_generalonthName As String
+    Dim strMonthName As String
     ''' <summary>
     ''' Int32 is the same type as Integer in VB.
     ''' </summary>
