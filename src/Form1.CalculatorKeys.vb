@@ -226,7 +226,7 @@ Partial Public Class Form1
                         ' operator is then stored again below.
                         cmdClear()
                     End If
-                    strThisValue = CStr(FormatNumber("0", 2, TriState.True, TriState.False, TriState.False))
+                    strThisValue = FormatNumber("0", 2, TriState.True, TriState.False, TriState.False)
             End Select
         Else
             strThisValue = txtPayment2.Text
@@ -237,8 +237,8 @@ Partial Public Class Form1
 
         ' The zero is written in the current culture's form, so the zero check at the start of
         ' each key still matches it.
-        txtPayment.Text = CStr(FormatNumber("0", 2, TriState.True, TriState.False, TriState.False))
-        txtPayment2.Text = CStr(FormatNumber("0", 2, TriState.True, TriState.False, TriState.False))
+        txtPayment.Text = FormatNumber("0", 2, TriState.True, TriState.False, TriState.False)
+        txtPayment2.Text = FormatNumber("0", 2, TriState.True, TriState.False, TriState.False)
         decimal_point = False
     End Sub
 
@@ -432,7 +432,7 @@ Partial Public Class Form1
             ' The separator is found by formatting zero in the current culture and reading its
             ' second character: "0.00" gives ".", "0,00" gives ",". The key then appends whichever
             ' one the parser will accept.
-            If Mid(CStr(FormatNumber("0", 2, TriState.True, TriState.False, TriState.False)), 2, 1) = "." Then
+            If Mid(FormatNumber("0", 2, TriState.True, TriState.False, TriState.False), 2, 1) = "." Then
                 txtPayment.Text = txtPayment.Text & "."
             Else
                 txtPayment.Text = txtPayment.Text & ","
@@ -483,13 +483,13 @@ Partial Public Class Form1
             End If
         Else
 
-            txtPayment2.Text = (FormatNumber("0", 2, TriState.True, TriState.False, TriState.False))
+            txtPayment2.Text = FormatNumber("0", 2, TriState.True, TriState.False, TriState.False)
             lblAmount.ForeColor = Color.Black
         End If
     End Sub
 
     Private Sub Update_Box()
-        lblAmount.Text = (FormatNumber(txtPayment2.Text, 2, TriState.True, TriState.False, TriState.False))
+        lblAmount.Text = FormatNumber(txtPayment2.Text, 2, TriState.True, TriState.False, TriState.False)
     End Sub
 
 

@@ -115,7 +115,7 @@ Partial Public Class Form1
             ' Day cells are 17 pixels wide and 13 high, with rows counted from Y 37. For example,
             ' e.X = 40 and e.Y = 60 give xCell 3, yCell 2 and iDay (2-1)*7+3 = 10.
             xCell = (e.X - 1) \ 17 + 1
-            yCell = Fix((e.Y - 37) \ 13) + 1
+            yCell = (e.Y - 37) \ 13 + 1
             iDay = (yCell - 1) * 7 + xCell
             ' An empty entry marks a grid slot with no day. Pressing it clears
             ' flgUserClickedNewDate and leaves txtCalendarDate as it was.

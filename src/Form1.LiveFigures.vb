@@ -28,7 +28,6 @@ Partial Public Class Form1
 
     Private Sub timTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles timTimer.Tick
         Dim intSmokedSince As Long
-        Dim intYindays As Long
 
         Try
             ' Both buffers are reset to their background bitmaps before anything is drawn, so the
@@ -188,9 +187,6 @@ Partial Public Class Form1
 
             ' Expectancy calculation:
             intSmokedSince = DateDiff("s", datDateStarted, Now) / 86400 * intSmokedPerDay * 6
-
-            Dim intYearsSmoked As Long = intSmokedSince / 525600
-            intYindays -= intYearsSmoked
 
             ' Cigarettes are counted from the start date to now, at 6 minutes each, and 525600 is
             ' minutes per 365-day year. At 20 a day for 3650 days that is 438000 min, about 0.83

@@ -487,7 +487,7 @@ Partial Public Class Form1
             ' The column is (arrayDay - 1) Mod 7 and the row is (arrayDay - 1) \ 7. For example,
             ' slot 10 is column 2, row 1: the box starts at x 34 + 8 = 42 and y 50, and the text
             ' starts at x 45.
-            objDisplay_Calendar.DrawString(aDateArray(arrayDay), GeneralFont7, BlackBrush, CInt(((arrayDay - 1) Mod 7) * 17) + (aDayWidth(CInt(aDateArray(arrayDay))) + 1), (37 + ((arrayDay - 1) \ 7) * 13))
+            objDisplay_Calendar.DrawString(aDateArray(arrayDay), GeneralFont7, BlackBrush, (((arrayDay - 1) Mod 7) * 17) + (aDayWidth(CInt(aDateArray(arrayDay))) + 1), (37 + ((arrayDay - 1) \ 7) * 13))
         Else
             'Draws current numerical days multiple of seven
 
@@ -495,7 +495,7 @@ Partial Public Class Form1
             ' For a multiple of seven, x 102 is column 6 (6 * 17), and (arrayDay - 2) \ 7 gives
             ' the same row as (arrayDay - 1) \ 7. Slot 14, for example, lands in column 6, row 1,
             ' at y 50.
-            objDisplay_Calendar.DrawString(aDateArray(arrayDay), GeneralFont7, BlackBrush, CInt(102) + (aDayWidth(CInt(aDateArray(arrayDay))) + 1), (37 + (((arrayDay - 2) \ 7) * 13)))
+            objDisplay_Calendar.DrawString(aDateArray(arrayDay), GeneralFont7, BlackBrush, 102 + (aDayWidth(CInt(aDateArray(arrayDay))) + 1), (37 + (((arrayDay - 2) \ 7) * 13)))
         End If
 
         xP = xC
