@@ -197,22 +197,22 @@ Partial Public Class Form1
 
     Private Sub mnuOther_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOther.Click
         Dim sMsg As String = ""
-        sMsg = sMsg & "Billable Buddy - The Original Billable Time Manager" & Chr(10) & Chr(13)
-        sMsg = sMsg & "EasyLoan - Visual Loan Analyzer" & Chr(10) & Chr(13)
-        sMsg = sMsg & "EasyFinance - Visual Loan and Investment Analyzer." & Chr(10) & Chr(13)
-        sMsg = sMsg & "Norlarix Money - World's best selling mobile personal finance manager." & Chr(10) & Chr(13)
-        sMsg = sMsg & "Games Pack 1 - Old Skool Classics." & Chr(10) & Chr(13)
-        sMsg = sMsg & "Games Pack 2 - Arcade Classics" & Chr(10) & Chr(13)
-        sMsg = sMsg & "Casino Sim - First with Real Prizes!" & Chr(10) & Chr(13)
-        sMsg = sMsg & "Enterprise Power Pack - Award Winning Business Titles" & Chr(10) & Chr(13)
-        sMsg = sMsg & "and many more ..." & Chr(10) & Chr(13)
+        sMsg = sMsg & "Billable Buddy - The Original Billable Time Manager" & vbLf & vbCr
+        sMsg = sMsg & "EasyLoan - Visual Loan Analyzer" & vbLf & vbCr
+        sMsg = sMsg & "EasyFinance - Visual Loan and Investment Analyzer." & vbLf & vbCr
+        sMsg = sMsg & "Norlarix Money - World's best selling mobile personal finance manager." & vbLf & vbCr
+        sMsg = sMsg & "Games Pack 1 - Old Skool Classics." & vbLf & vbCr
+        sMsg = sMsg & "Games Pack 2 - Arcade Classics" & vbLf & vbCr
+        sMsg = sMsg & "Casino Sim - First with Real Prizes!" & vbLf & vbCr
+        sMsg = sMsg & "Enterprise Power Pack - Award Winning Business Titles" & vbLf & vbCr
+        sMsg = sMsg & "and many more ..." & vbLf & vbCr
         MsgBox(sMsg, MsgBoxStyle.Information, "Other Great Titles!")
     End Sub
 
 
     Private Sub mnuAbout_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAbout.Click
-        MsgBox("My Last Cigarette V3.04" & Chr(10) & Chr(13) & "(C) 2003" & Chr(10) & Chr(13) & "Norlarix Mobile Solutions" & Chr(10) & Chr(13) & _
-        "Concept, Design and Coding:" & Chr(10) & Chr(13) & "John Doe" & Chr(10) & Chr(13) & "http://www.vendor.example", MsgBoxStyle.Information, "About")
+        MsgBox("My Last Cigarette V3.04" & vbLf & vbCr & "(C) 2003" & vbLf & vbCr & "Norlarix Mobile Solutions" & vbLf & vbCr & _
+        "Concept, Design and Coding:" & vbLf & vbCr & "John Doe" & vbLf & vbCr & "http://www.vendor.example", MsgBoxStyle.Information, "About")
     End Sub
 
     Private Sub mnuRegister_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRegister.Click
@@ -254,8 +254,8 @@ Partial Public Class Form1
 
     Private Sub mnuVersionHistory_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuVersionHistory.Click
         Dim sMsg As String = ""
-        sMsg = sMsg & "V4.04 Compatibility check at startup." & Chr(10) & Chr(13)
-        sMsg = sMsg & "V4.03 Latest Microsoft .NET Core." & Chr(10) & Chr(13)
+        sMsg = sMsg & "V4.04 Compatibility check at startup." & vbLf & vbCr
+        sMsg = sMsg & "V4.03 Latest Microsoft .NET Core." & vbLf & vbCr
 
 
         MsgBox(sMsg, MsgBoxStyle.Information, "Version History.")

@@ -325,19 +325,19 @@ Partial Public Class Form1
 
     Private Sub Save_Settings()
         ' All checks run before any write, so invalid input leaves the database unchanged.
-        If Not IsDate(txtQuit.Text) Then MsgBox("Date that you quit smoking is invalid", 48, "Invalid date.") : Exit Sub
-        If Not IsDate(txtStarted.Text) Then MsgBox("Date that you started smoking is invalid.", 48, "Invalid date.") : Exit Sub
-        If Not IsNumeric(txtPerDay.Text) Then MsgBox("Invalid quantity of cigarettes smoked per day.", 48, "Invalid quantity.") : Exit Sub
-        If Not IsNumeric(txtPerPacket.Text) Then MsgBox("Invalid price per packet.", 48, "Invalid price.") : Exit Sub
-        If Not IsNumeric(txtExpected.Text) Then MsgBox("Invalid life expectancy entered.", 48, "Invalid price.") : Exit Sub
-        If DateValue(txtQuit.Text) > Now Then MsgBox("Invalid date. Date you quit cannot be in the future", 48, "Invalid date.") : Exit Sub
+        If Not IsDate(txtQuit.Text) Then MsgBox("Date that you quit smoking is invalid", MsgBoxStyle.Exclamation, "Invalid date.") : Exit Sub
+        If Not IsDate(txtStarted.Text) Then MsgBox("Date that you started smoking is invalid.", MsgBoxStyle.Exclamation, "Invalid date.") : Exit Sub
+        If Not IsNumeric(txtPerDay.Text) Then MsgBox("Invalid quantity of cigarettes smoked per day.", MsgBoxStyle.Exclamation, "Invalid quantity.") : Exit Sub
+        If Not IsNumeric(txtPerPacket.Text) Then MsgBox("Invalid price per packet.", MsgBoxStyle.Exclamation, "Invalid price.") : Exit Sub
+        If Not IsNumeric(txtExpected.Text) Then MsgBox("Invalid life expectancy entered.", MsgBoxStyle.Exclamation, "Invalid price.") : Exit Sub
+        If DateValue(txtQuit.Text) > Now Then MsgBox("Invalid date. Date you quit cannot be in the future", MsgBoxStyle.Exclamation, "Invalid date.") : Exit Sub
         ' The start date must be strictly earlier than the quit date.
-        If DateValue(txtStarted.Text) >= DateValue(txtQuit.Text) Then MsgBox("Invalid date. The date that you first started smoking cannot be greater or equal to the date that you stopped.", 48, "Invalid date.") : Exit Sub
+        If DateValue(txtStarted.Text) >= DateValue(txtQuit.Text) Then MsgBox("Invalid date. The date that you first started smoking cannot be greater or equal to the date that you stopped.", MsgBoxStyle.Exclamation, "Invalid date.") : Exit Sub
 
         ' The minimums are 1 per day and 0.1 per packet. Life expectancy has only the numeric
         ' check.
-        If CDbl(txtPerDay.Text) < 1 Then MsgBox("Invalid quantity of cigarettes smoked per day.", 48, "Invalid quantity.") : Exit Sub
-        If CDbl(txtPerPacket.Text) < 0.1 Then MsgBox("Invalid price per packet. Price is in dollars/pounds etc.", 48, "Invalid price.") : Exit Sub
+        If CDbl(txtPerDay.Text) < 1 Then MsgBox("Invalid quantity of cigarettes smoked per day.", MsgBoxStyle.Exclamation, "Invalid quantity.") : Exit Sub
+        If CDbl(txtPerPacket.Text) < 0.1 Then MsgBox("Invalid price per packet. Price is in dollars/pounds etc.", MsgBoxStyle.Exclamation, "Invalid price.") : Exit Sub
 
         fraSettings.Visible = False
         dblPricePerPacket = CDbl(txtPerPacket.Text)

@@ -28,7 +28,7 @@ Partial Public Class Form1
 
     Private Sub Form1_Load(ByVal sender As Object, _
             ByVal e As System.EventArgs) Handles MyBase.Load
-        '‹Create Any Critical resource that is always required at runtime
+        'Create Any Critical resource that is always required at runtime
 
         CheckRegionalSettings()
 
@@ -86,7 +86,7 @@ Partial Public Class Form1
             lblSavedPA.TextAlign = ContentAlignment.TopCenter
 
 
-            '‹Load the Splash sceern First
+            'Load the Splash sceern First
             STREAM_GENERAL = ASM_GENERAL.GetManifestResourceStream("Cigarette.Splash.gif")
             picSplash.Image = New Bitmap(STREAM_GENERAL)
 
@@ -197,7 +197,7 @@ Partial Public Class Form1
             ' DateValue keeps only the date part. Hour and minute are read separately below and
             ' put back by the rebuild, so txtQuitH and txtQuitM must be filled before it runs.
             datDateStopped = DateValue(sTemp)
-            '‹Date/Time Stopped
+            'Date/Time Stopped
             If Hour(sTemp) < 10 Then
                 txtQuitH.Text = "0" & Hour(sTemp)
             Else
@@ -219,13 +219,13 @@ Partial Public Class Form1
             End If
             txtQuit.Text = DateValue(datDateStopped)
 
-            '‹Price per Packet
+            'Price per Packet
             txtPerPacket.Text = FormatNumber(dblPricePerPacket, 2, TriState.True, TriState.False, TriState.False)
-            '‹Number Smoked
+            'Number Smoked
             txtPerDay.Text = CStr(intSmokedPerDay)
 
             datDateStarted = DateValue(sTemp2)
-            '‹Date/Time Started
+            'Date/Time Started
             If Hour(sTemp2) < 10 Then
                 txtStartedH.Text = "0" & Hour(sTemp2)
             Else
@@ -244,7 +244,7 @@ Partial Public Class Form1
             End If
             txtStarted.Text = DateValue(datDateStarted)
 
-            '‹Expected Life
+            'Expected Life
             txtExpected.Text = dblExpected
 
             datNow = Now()
